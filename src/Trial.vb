@@ -33,11 +33,11 @@ Public Class Trial
 
     Public Declare Ansi Function IsDebuggerPresent Lib "kernel32" Alias "IsDebuggerPresent" () As Integer
 
-    Public Declare Ansi Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Integer
+    Public Declare Ansi Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As IntPtr
 
-    Public Declare Ansi Function FreeLibrary Lib "kernel32" Alias "FreeLibrary" (ByVal hLibModule As Integer) As Integer
+    Public Declare Ansi Function FreeLibrary Lib "kernel32" Alias "FreeLibrary" (ByVal hLibModule As IntPtr) As Integer
 
-    Public Declare Ansi Function GetProcAddress Lib "kernel32" Alias "GetProcAddress" (ByVal hModule As Integer, ByVal lpProcName As String) As Integer
+    Public Declare Ansi Function GetProcAddress Lib "kernel32" Alias "GetProcAddress" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
 
     Sub LoadProgramUnreg(ByVal DaysUsed As String)
         ' Tip and Form1 are the default form instances, so the checkbox state is that of the
@@ -106,8 +106,8 @@ Public Class Trial
     End Sub
 
     Public Sub AntiDebug()
-        Dim pDebugBreak As Integer
-        Dim api As Integer
+        Dim pDebugBreak As IntPtr
+        Dim api As IntPtr
 
         'set up our own GetProcAddress call for the IsDebuggerPresent
 
