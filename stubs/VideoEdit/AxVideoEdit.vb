@@ -107,6 +107,7 @@ Namespace AxVIDEOEDITLib
             End If
             Using g As Graphics = Graphics.FromImage(frame)
                 Dim text As String = String.Join(vbLf, effects.Select(Function(fx) fx.Kind.ToString() & ": " & String.Join(", ", fx.Params)))
+                g.FillRectangle(Brushes.Black, New RectangleF(New PointF(4, 4), g.MeasureString(text, Font)))
                 g.DrawString(text, Font, Brushes.Yellow, 4, 4)
             End Using
             BackgroundImage = frame
