@@ -72,8 +72,9 @@ Namespace Encryption
         End Function
 
         Private Function SizedKey(ByVal key As Data) As Byte()
-            Dim size As Integer = algorithm.LegalKeySizes(0).MaxSize \ 8
-            For bits As Integer = algorithm.LegalKeySizes(0).MinSize To algorithm.LegalKeySizes(0).MaxSize Step algorithm.LegalKeySizes(0).SkipSize
+            Dim sizes As KeySizes = algorithm.LegalKeySizes(0)
+            Dim size As Integer = sizes.MaxSize \ 8
+            For bits As Integer = sizes.MinSize To sizes.MaxSize Step sizes.SkipSize
                 If bits \ 8 >= key.Bytes.Length Then
                     size = bits \ 8
                     Exit For

@@ -137,7 +137,7 @@ Namespace AxVIDEOEDITLib
             args &= " -vf " & PosterizeFilter() & " -c:v wmv2 -b:v " & bitrate & " -c:a wmav2 -b:a 64k -progress pipe:1 -nostats " & Quote(file)
             Dim duration As Integer = CInt(Math.Round(GetTotalDuration()))
             If Not IsHandleCreated Then CreateHandle()
-            Dim ffmpeg As Process = Process.Start(New ProcessStartInfo("ffmpeg", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim ffmpeg As Process = StartTool("ffmpeg", args)
             saving = ffmpeg
             RaiseEvent Processing(Me, New _DVideoEditEvents_ProcessingEvent(0, duration))
             Threading.Tasks.Task.Run(Sub() Follow(ffmpeg, duration))
@@ -186,8 +186,12 @@ Namespace AxVIDEOEDITLib
             Return """" & file & """"
         End Function
 
+        Private Shared Function StartTool(ByVal tool As String, ByVal args As String) As Process
+            Return Process.Start(New ProcessStartInfo(tool, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        End Function
+
         Private Shared Function RunTool(ByVal tool As String, ByVal args As String) As String
-            Using run As Process = Process.Start(New ProcessStartInfo(tool, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Using run As Process = StartTool(tool, args)
                 Dim output As String = run.StandardOutput.ReadToEnd()
                 run.WaitForExit()
                 Return output
