@@ -7,7 +7,7 @@ Imports HardwareMotherboardID
 Public Class Form1
     ''' <summary>
     ''' Duration reported by GetFileDuration for the opened video, used as the end point of every
-    ''' clip and effect. It is 0 before any open and after a cancelled open.
+    ''' clip and effect. It is 0 before any open, and a cancelled open keeps the video opened before.
     ''' </summary>
     Private iDur As Double
     ''' <summary>
@@ -482,7 +482,7 @@ Public Class Form1
             End If
             _file = True
             Effect()
-        Else
+        ElseIf Not _file Then
             iDur = 0
         End If
     End Sub
@@ -508,6 +508,8 @@ Public Class Form1
             ' The stored index selects the filter. Text boxes that were already set are kept
             ' because of openEFX.
             cboFilter.SelectedIndex = CInt(InputFile.ReadLine)
+            ' The same index raises no change event, so the handler is called here.
+            If openEFX Then cboFilter_SelectedIndexChanged(cboFilter, EventArgs.Empty)
             InputFile.Close()
         End If
     End Sub

@@ -59,11 +59,16 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub CancellingTheOpenLeavesTheTimelineEmpty()
+    Public Sub CancellingTheOpenLeavesTheTimelineAsItWas()
         Run(Sub()
                 Dim main = OpenVideo(Nothing)
                 Assert.Equal({"Timeline empty, cannot processed"}, Messages(Sub() Click(main.btnstart)))
                 Assert.Equal(0.0, main.AxVideoEdit1.GetTotalDuration())
+
+                OpenVideo(Video)
+                OpenVideo(Nothing)
+                Assert.Empty(Messages(Sub() main.cboFilter.SelectedIndex = 5))
+                Assert.InRange(main.AxVideoEdit1.GetTotalDuration(), 1.9, 2.1)
             End Sub)
     End Sub
 
@@ -123,6 +128,16 @@ Public Class MainWindowTests
                 ChooseFile(main.OpenFileDialog2, efx, Sub() Click(main.OpenToolStripMenuItem))
                 Assert.Equal(32, main.cboFilter.SelectedIndex)
                 Assert.Equal({12, 77, 2, 3}, Settings(main))
+
+                ' The same file again, its filter already chosen: the preview takes its values,
+                ' and the next filter change loads that filter's preset.
+                main.TextBox4.Text = "50"
+                OpenVideo(Video)
+                ChooseFile(main.OpenFileDialog2, efx, Sub() Click(main.OpenToolStripMenuItem))
+                Dim cartoon = Timeline(main, "effects")(1)
+                Assert.Equal({"32", "77", "2", "3"}, DirectCast(cartoon.GetType().GetField("Params").GetValue(cartoon), String()))
+                main.cboFilter.SelectedIndex = 5
+                Assert.Equal({8, 1, 100, 1}, Settings(main))
             End Sub)
     End Sub
 
