@@ -9,8 +9,8 @@ Public Class Save
         AxVideoEdit1.LicenseKey = "YOUR-LICENSE-KEY"
 
         Dim Path As String = (dir & "\ToonIt\Profiles\")
-        ' Directory.GetFiles throws if the Profiles folder does not exist.
-        Dim files() As String = Directory.GetFiles(path, "*.prx")
+        ' A missing Profiles folder lists no custom profiles.
+        Dim files() As String = If(Directory.Exists(path), Directory.GetFiles(path, "*.prx"), New String() {})
         Dim f As String
         For Each f In files
             ' Shows only the bare name, e.g. "...\ToonIt\Profiles\High.prx" becomes "High". The
@@ -26,10 +26,10 @@ Public Class Save
             codecList.Items.Add(AxVideoEdit1.WMVProfiles.FindWMVProfileName(i))
         Next i
 
-        ' Both lists need at least one entry, since setting index 0 on an empty ComboBox throws
-        ' ArgumentOutOfRangeException.
+        ' Setting index 0 on an empty ComboBox throws ArgumentOutOfRangeException, and the custom
+        ' profile list is empty when no .prx file is there.
         codecList.SelectedIndex = 0
-        cboWMVProfiles.SelectedIndex = 0
+        If cboWMVProfiles.Items.Count > 0 Then cboWMVProfiles.SelectedIndex = 0
 
     End Sub
 
@@ -95,10 +95,10 @@ Public Class Save
     End Sub
 
     Private Sub AxVideoEdit1_Processing(ByVal sender As System.Object, ByVal e As AxVIDEOEDITLib._DVideoEditEvents_ProcessingEvent) Handles AxVideoEdit1.Processing
-        ProgressBar1.Value = e.iCurPos
         If e.iDuration <> 0 Then
             ProgressBar1.Maximum = e.iDuration
         End If
+        ProgressBar1.Value = e.iCurPos
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

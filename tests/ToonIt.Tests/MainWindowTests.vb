@@ -150,6 +150,9 @@ Public Class MainWindowTests
                 ChooseFile(main.SaveFileDialog1, wmv, Sub() Click(main.SavToolStripMenuItem))
                 Dim save = Forms.Save
                 Assert.True(save.Visible)
+                ' The control may report a position past the bar's first maximum of 100.
+                DirectCast(GetType(AxVIDEOEDITLib.AxVideoEdit).GetField("ProcessingEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(save.AxVideoEdit1), AxVIDEOEDITLib._DVideoEditEvents_ProcessingEventHandler).Invoke(save.AxVideoEdit1, New AxVIDEOEDITLib._DVideoEditEvents_ProcessingEvent(150, 300))
+                Assert.Equal({150, 300}, {save.ProgressBar1.Value, save.ProgressBar1.Maximum})
                 ' Under Mono the listed name keeps the path's last separator: "/ToonIt".
                 Assert.Contains(save.cboWMVProfiles.Items.Cast(Of String)(), Function(name) name.EndsWith("ToonIt"))
                 save.optoutputwmv9.Checked = True
@@ -167,6 +170,25 @@ Public Class MainWindowTests
                 Assert.True(WaitFor(Function() save.IsDisposed, 60))
                 Assert.Equal(save.ProgressBar1.Maximum, save.ProgressBar1.Value)
                 Assert.InRange(main.AxVideoEdit1.GetFileDuration(wmv), 1.9, 2.3)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheExportDialogOpensWithoutAProfilesFolder()
+        Run(Sub()
+                Forms.Trial.FullVersion = True
+                Dim main = OpenVideo(Video)
+                Dim aside As String = Profiles & "-aside"
+                Directory.Move(Profiles, aside)
+                Try
+                    ChooseFile(main.SaveFileDialog1, Path.Combine(Folder, "unused.wmv"), Sub() Click(main.SavToolStripMenuItem))
+                    Dim save = Forms.Save
+                    Assert.True(save.Visible)
+                    Assert.Empty(save.cboWMVProfiles.Items)
+                    Assert.Equal(0, save.codecList.SelectedIndex)
+                Finally
+                    Directory.Move(aside, Profiles)
+                End Try
             End Sub)
     End Sub
 
