@@ -33,6 +33,12 @@ Public Class MainWindowTests
         Return DirectCast(GetType(AxVIDEOEDITLib.AxVideoEdit).GetField(part, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main.AxVideoEdit1), IList)
     End Function
 
+    ''' <summary>The filter index and three settings that the preview's cartoon effect was given.</summary>
+    Private Shared Function CartoonParams(ByVal main As ToonIt.Form1) As String()
+        Dim cartoon = Timeline(main, "effects")(1)
+        Return DirectCast(cartoon.GetType().GetField("Params").GetValue(cartoon), String())
+    End Function
+
     Private Shared Function Settings(ByVal main As ToonIt.Form1) As Integer()
         Return {main.HScrollBar1.Value, main.HScrollBar4.Value, main.HScrollBar5.Value, main.HScrollBar6.Value}
     End Function
@@ -88,8 +94,7 @@ Public Class MainWindowTests
                 OpenVideo(Video)
                 main.cboFilter.SelectedIndex = 32
                 Assert.Equal({12, 16, 2, 3}, Settings(main))
-                Dim cartoon = Timeline(main, "effects")(1)
-                Assert.Equal({"32", "16", "2", "3"}, DirectCast(cartoon.GetType().GetField("Params").GetValue(cartoon), String()))
+                Assert.Equal({"32", "16", "2", "3"}, CartoonParams(main))
             End Sub)
     End Sub
 
@@ -134,8 +139,7 @@ Public Class MainWindowTests
                 main.TextBox4.Text = "50"
                 OpenVideo(Video)
                 ChooseFile(main.OpenFileDialog2, efx, Sub() Click(main.OpenToolStripMenuItem))
-                Dim cartoon = Timeline(main, "effects")(1)
-                Assert.Equal({"32", "77", "2", "3"}, DirectCast(cartoon.GetType().GetField("Params").GetValue(cartoon), String()))
+                Assert.Equal({"32", "77", "2", "3"}, CartoonParams(main))
                 main.cboFilter.SelectedIndex = 5
                 Assert.Equal({8, 1, 100, 1}, Settings(main))
             End Sub)
