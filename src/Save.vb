@@ -3,12 +3,11 @@ Imports System.IO
 Public Class Save
 
     Dim dir As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-    Dim frmProgress As Form2
     Dim iDur As Double
     Private Sub Save_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AxVideoEdit1.LicenseKey = "YOUR-LICENSE-KEY"
 
-        Dim Path As String = (dir & "\ToonIt\Profiles\")
+        Dim path As String = dir & "\ToonIt\Profiles\"
         ' A missing Profiles folder lists no custom profiles.
         Dim files() As String = If(Directory.Exists(path), Directory.GetFiles(path, "*.prx"), New String() {})
         Dim f As String
@@ -78,7 +77,7 @@ Public Class Save
 
             If optoutputwmv8.Checked = True Then
                 AxVideoEdit1.OutputWMV = True
-                AxVideoEdit1.WMVProfile = codeclist.SelectedIndex
+                AxVideoEdit1.WMVProfile = codecList.SelectedIndex
             ElseIf optoutputwmv9.Checked = True Then
                 AxVideoEdit1.OutputWMV = True
                 AxVideoEdit1.WMVCustomFileName = dir & "\ToonIt\Profiles\" & cboWMVProfiles.SelectedItem & ".prx"
