@@ -1,5 +1,4 @@
 Option Strict On
-Imports HardwareMotherboardID
 ''' <summary>
 ''' Main window. The filter list, the preset table in cboFilter_SelectedIndexChanged and the .efx
 ''' files all rely on the same filter index, so items must not be reordered.
@@ -77,7 +76,7 @@ Public Class Form1
         Else
             ' Posterize takes the Colors value (0 to 255). The second effect takes the filter
             ' index as a string, plus the three settings.
-            AxVideoEdit1.AddEffect(VIDEOEDITLib.MYEFFECT.MYEFFECT_FILTER, 0, iDur, "Posterize", HScrollBar1.Value.ToString(), CStr(0), CStr(0))
+            AxVideoEdit1.AddEffect(VIDEOEDITLib.MYEFFECT.MYEFFECT_FILTER, 0, iDur, "Posterize", HScrollBar1.Value.ToString(), "0", "0")
             AxVideoEdit1.AddEffect(VIDEOEDITLib.MYEFFECT.MYEFFECT_KB, 0, iDur, cboFilter.SelectedIndex.ToString(), HScrollBar4.Value.ToString(), HScrollBar5.Value.ToString(), HScrollBar6.Value.ToString())
             AxVideoEdit1.Preview()
         End If
@@ -131,20 +130,18 @@ Public Class Form1
     ''' cut to 255, and anything below 1 becomes 0.
     ''' </summary>
     Private Sub txtHS1Value_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtHS1Value.TextChanged
-        Dim str As String
         Dim x As Integer
-        str = txtHS1Value.Text
-        If Not Integer.TryParse(str, x) Then
-            txtHS1Value.Text = CStr(0)
+        If Not Integer.TryParse(txtHS1Value.Text, x) Then
+            txtHS1Value.Text = "0"
         End If
         ' CDbl is reached only with integer text, because the TryParse branch has already replaced
         ' anything else. With Maximum 264 and the default LargeChange of 10, the user can scroll
         ' only up to 264 - 10 + 1 = 255, which matches this bound.
         If CDbl(txtHS1Value.Text) > 255 Then
-            txtHS1Value.Text = CStr(255)
+            txtHS1Value.Text = "255"
             HScrollBar1.Value = CInt(txtHS1Value.Text)
         ElseIf CDbl(txtHS1Value.Text) < 1 Then
-            txtHS1Value.Text = CStr(0)
+            txtHS1Value.Text = "0"
             HScrollBar1.Value = CInt(txtHS1Value.Text)
         Else
             HScrollBar1.Value = CInt(txtHS1Value.Text)
@@ -154,53 +151,47 @@ Public Class Form1
     ''' Same rules as txtHS1Value_TextChanged, but the upper bound is 100.
     ''' </summary>
     Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox4.TextChanged
-        Dim str As String
         Dim x As Integer
-        str = TextBox4.Text
-        If Not Integer.TryParse(str, x) Then
-            TextBox4.Text = CStr(0)
+        If Not Integer.TryParse(TextBox4.Text, x) Then
+            TextBox4.Text = "0"
         End If
         ' Maximum 109 with LargeChange 10 lets the user reach 109 - 10 + 1 = 100, the same bound
         ' set here.
         If CDbl(TextBox4.Text) > 100 Then
-            TextBox4.Text = CStr(100)
+            TextBox4.Text = "100"
             HScrollBar4.Value = CInt(TextBox4.Text)
         ElseIf CDbl(TextBox4.Text) < 1 Then
-            TextBox4.Text = CStr(0)
+            TextBox4.Text = "0"
             HScrollBar4.Value = CInt(TextBox4.Text)
         Else
             HScrollBar4.Value = CInt(TextBox4.Text)
         End If
     End Sub
     Private Sub TextBox5_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
-        Dim str As String
         Dim x As Integer
-        str = TextBox5.Text
-        If Not Integer.TryParse(str, x) Then
-            TextBox5.Text = CStr(0)
+        If Not Integer.TryParse(TextBox5.Text, x) Then
+            TextBox5.Text = "0"
         End If
         If CDbl(TextBox5.Text) > 100 Then
-            TextBox5.Text = CStr(100)
+            TextBox5.Text = "100"
             HScrollBar5.Value = CInt(TextBox5.Text)
         ElseIf CDbl(TextBox5.Text) < 1 Then
-            TextBox5.Text = CStr(0)
+            TextBox5.Text = "0"
             HScrollBar5.Value = CInt(TextBox5.Text)
         Else
             HScrollBar5.Value = CInt(TextBox5.Text)
         End If
     End Sub
     Private Sub TextBox6_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox6.TextChanged
-        Dim str As String
         Dim x As Integer
-        str = TextBox6.Text
-        If Not Integer.TryParse(str, x) Then
-            TextBox6.Text = CStr(0)
+        If Not Integer.TryParse(TextBox6.Text, x) Then
+            TextBox6.Text = "0"
         End If
         If CDbl(TextBox6.Text) > 100 Then
-            TextBox6.Text = CStr(100)
+            TextBox6.Text = "100"
             HScrollBar6.Value = CInt(TextBox6.Text)
         ElseIf CDbl(TextBox6.Text) < 1 Then
-            TextBox6.Text = CStr(0)
+            TextBox6.Text = "0"
             HScrollBar6.Value = CInt(TextBox6.Text)
         Else
             HScrollBar6.Value = CInt(TextBox6.Text)
@@ -477,8 +468,6 @@ Public Class Form1
             iDur = AxVideoEdit1.GetFileDuration(OpenFileDialog1.FileName)
             If iDur = 0 Then
                 iDur = 1.0
-            Else
-                iDur = iDur
             End If
             _file = True
             Effect()

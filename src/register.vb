@@ -2,7 +2,7 @@ Imports Microsoft.Win32
 
 ''' <summary>
 ''' Unlock ToonIt: takes a name and its serial, which must be the first 16 characters of the
-''' encrypted name (the rule that Trial_Load checks at every start), and stores the registration.
+''' encrypted name (the rule that the trial window's load checks at every start), and stores the registration.
 ''' </summary>
 Public Class register
 
